@@ -64,11 +64,11 @@ Public Class MetaDatosCAPRA
     Public Sub New()
         Dim EmptyString As String = "-"
         Title = "AME file"
-        ' Date.ToString follows the current culture, so the text only matches what
-        ' CreationDateToFecha expects under a culture with that layout. Today carries no time of
-        ' day, so the stored time is midnight.
-        CreationDate = New Date(Today.Year, Today.Month, Today.Day, _
-            Today.Hour, Today.Minute, Today.Second).ToString
+        ' The text takes the layout "dd/MM/yyyy hh:mm:ss a.m." that CreationDateToFecha reads,
+        ' whatever the current culture.
+        Dim Ahora As Date = Now
+        CreationDate = Ahora.ToString("dd/MM/yyyy hh:mm:ss ", Globalization.CultureInfo.InvariantCulture) & _
+            If(Ahora.Hour < 12, "a.m.", "p.m.")
         Version = "1.0"
         [Abstract] = "AME file created by program "
         IndividualName = " "

@@ -79,6 +79,17 @@ Public Class MetaDatosCAPRATests
     End Sub
 
     <Fact>
+    Public Sub CreationDateToFechaReadsANewRecordMadeUnderAnotherCulture()
+        Dim Cultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.InRange(New MetaDatosCAPRA().CreationDateToFecha(), Now.AddMinutes(-1), Now)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cultura
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CreationDateToFechaThrowsOnATextShorterThan24Characters()
         Dim MD As New MetaDatosCAPRA With {.CreationDate = "05/03/2020 03:30:15 p.m"}
         Assert.ThrowsAny(Of Exception)(Sub() MD.CreationDateToFecha())
