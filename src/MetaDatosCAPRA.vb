@@ -192,8 +192,7 @@ Public Class MetaDatosCAPRA
             ' that is Nothing throws here and returns False, and anything already written stays in
             ' the stream.
             binWriter.Write(Title)
-            Dim Datestring As String = CreationDate
-            binWriter.Write(Datestring)
+            binWriter.Write(CreationDate)
             binWriter.Write(Version)
             binWriter.Write([Abstract])
 
@@ -337,8 +336,7 @@ Public Class MetaDatosCAPRA
             hora = hora + 12
             If hora = 24 Then hora = 12
         End If
-        Dim tarea As New Date(anio, mes, dia, hora, min, seg)
-        Return tarea
+        Return New Date(anio, mes, dia, hora, min, seg)
     End Function
 
 #End Region
