@@ -74,19 +74,19 @@ Public Class MetaDatosCAPRA
         IndividualName = " "
         Organization = My.Application.Info.CompanyName
         PositionName = "Put here the position of the author"
-        Phone = [EmptyString]
-        Fax = [EmptyString]
-        Address = [EmptyString]
-        City = [EmptyString]
-        AdministrativeArea = [EmptyString]
-        ZipCode = [EmptyString]
-        Country = [EmptyString]
-        Email = [EmptyString]
-        KeyWord = [EmptyString]
-        AccessConstrains = [EmptyString]
-        UseConstrains = [EmptyString]
-        Language = [EmptyString]
-        CharacterSet = [EmptyString]
+        Phone = EmptyString
+        Fax = EmptyString
+        Address = EmptyString
+        City = EmptyString
+        AdministrativeArea = EmptyString
+        ZipCode = EmptyString
+        Country = EmptyString
+        Email = EmptyString
+        KeyWord = EmptyString
+        AccessConstrains = EmptyString
+        UseConstrains = EmptyString
+        Language = EmptyString
+        CharacterSet = EmptyString
 
         ' North and east start far below south and west, so the box is inverted (north < south)
         ' until real limits are assigned.
@@ -95,7 +95,7 @@ Public Class MetaDatosCAPRA
         WestBound = 1.0E+20
         EastBound = -1.0E+20
 
-        Url = [EmptyString]
+        Url = EmptyString
 
     End Sub
 
